@@ -11,11 +11,11 @@ Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Cria as ligações
-        Dados.AdicionarLigacao(DataGate.GestorLigacoes.LigTipo.ACCESS, "Access")
+        Dados.AdicionarLigacao(DataGate.GestorLigacoes.LigTipo.MSACCESS, "Access")
         ' The names given here are the keys that the handlers below pass to Configurar and
         ' Executar, so renaming one means renaming every use.
-        Dados.AdicionarLigacao(DataGate.GestorLigacoes.LigTipo.SQL200X, "SQL200X")
-        Dados.AdicionarLigacao(DataGate.GestorLigacoes.LigTipo.SQLCOMPACT, "SQLCompact")
+        Dados.AdicionarLigacao(DataGate.GestorLigacoes.LigTipo.MSSQL, "SQL200X")
+        Dados.AdicionarLigacao(DataGate.GestorLigacoes.LigTipo.MSSQLC, "SQLCompact")
 
         'Gera Log ?
         Dados.ErrosParaLog = True
@@ -51,7 +51,7 @@ Public Class Form1
         Try
             ' Only this call passes a query type and the value 15; the Access and SQLCompact calls
             ' use the shorter form.
-            SQLDGV.DataSource = Dados.Executar("SQL200X", SQLQuery.Text, DataGate.GestorLigacoes.TipoQuery.TABLE, 15)
+            SQLDGV.DataSource = Dados.Executar("SQL200X", SQLQuery.Text, DataGate.GestorLigacoes.TipoQuery.Texto, 15)
         Catch ex As Exception
             MsgBox(ex.InnerException.Message)
         End Try

@@ -9,7 +9,7 @@ Imports System.Data.SqlServerCe
 ''' <summary>
 ''' Representa uma connectionstring SQL Compact Edition.
 ''' </summary>
-Friend Class SQLCMotor
+Partial Friend Class SQLCMotor
 
 #Region "dados envolvidos na estrutura"
 
@@ -18,34 +18,17 @@ Friend Class SQLCMotor
         StoredProcedure
     End Enum
 
-    Public Structure Conf
-        Public Password As String
-        Public DataSource As String
-    End Structure
-
-    Public ReadOnly Property Nome() As String
-        Get
-            Return omeuNome
-        End Get
-    End Property
     Public ReadOnly Property Tipo() As String
         Get
             Return "SQLCOMPACT"
         End Get
     End Property
 
-    Private omeuNome As String
-    Public Configuracao As New Conf
-
     Private Parametros As New Dictionary(Of String, Object)
 
 #End Region
 
 #Region "métodos e vars"
-
-    Public Sub New(ByVal MeuNome As String)
-        omeuNome = MeuNome
-    End Sub
 
     ''' <summary>
     ''' The command keeps its default type, so the query always runs as text.

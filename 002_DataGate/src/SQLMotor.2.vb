@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Representa uma connectionstring SQL, para SQL Server 2005/2008. Não suporta WinAuth à data
 ''' </summary>
-Friend Class SQLMotor
+Partial Friend Class SQLMotor
 
 #Region "dados envolvidos na estrutura"
 
@@ -10,18 +10,6 @@ Friend Class SQLMotor
         StoredProcedure
     End Enum
 
-    Public Structure Conf
-        Public Username As String
-        Public Password As String
-        Public DataSource As String
-        Public NomeBD As String
-    End Structure
-
-    Public ReadOnly Property Nome() As String
-        Get
-            Return omeuNome
-        End Get
-    End Property
     ''' <summary>
     ''' This is a constant tag; SQLCMotor returns "SQLCOMPACT".
     ''' </summary>
@@ -31,18 +19,11 @@ Friend Class SQLMotor
         End Get
     End Property
 
-    Private omeuNome As String
-    Public Configuracao As New Conf
-
     Private Parametros As New Dictionary(Of String, Object)
 
 #End Region
 
 #Region "métodos e vars"
-
-    Public Sub New(ByVal MeuNome As String)
-        omeuNome = MeuNome
-    End Sub
 
     ''' <summary>
     ''' Timeout is in seconds. On failure an empty DataTable is returned, unless ReportarErro throws
@@ -93,31 +74,6 @@ Friend Class SQLMotor
             Parametros.Clear()
             Return New DataTable
         End Try
-
-    End Function
-
-    ''' <summary>
-    ''' Testa a coneccao com o garantido na propriedade Configuracao e retorna True em caso de successo
-    ''' </summary>
-    Public Function Testar() As Boolean
-
-        ' Returns False on failure, unless ReportarErro throws instead.
-        Dim ConStr As String = ConstroiConnectionString()
-
-        Dim cn As New SqlClient.SqlConnection(ConStr)
-     
-        Try
-
-            cn.Open()
-            cn.Close()
-            Return True
-
-        Catch ex As Exception
-
-            ER.ReportarErro(ErrorReporting.NV.DB, ex.Message, Me.Nome)
-            Return False
-        End Try
-
 
     End Function
 

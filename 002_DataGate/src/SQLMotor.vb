@@ -1,14 +1,13 @@
 Imports System.Data.SqlClient
 
 ''' <summary>
-''' Engine for SQL Server. The connection string is rebuilt from Configuracao and the parameter list
-''' on every call, so changes apply to the next query or test.
+''' Engine for SQL Server. The connection string is rebuilt from Configuracao on every call, so
+''' changes apply to the next query or test.
 ''' </summary>
-Friend Class SQLMotor
+Partial Friend Class SQLMotor
 
     'nome deste motor
     Private omeuNome As String
-    Private parametros As Generic.List(Of String)
 
     'apenas o nome é fornecido ao motor
     Sub New(MeuNome As String)
@@ -19,7 +18,6 @@ Friend Class SQLMotor
         'na connectionstring, tenho de interceptar a inicialização da variável e acrescentar a validação
         'do user/pass)
         omeuNome = MeuNome
-        parametros = New Generic.List(Of String)
     End Sub
 
     'configurações propriamente ditas
@@ -31,56 +29,7 @@ Friend Class SQLMotor
     End Structure
     Public Configuracao As Conf
 
-    'Método para adicionar parâmetros adicionais à Connectionstring
-    Public Sub AdicionarParametro(param As String, valor As String)
-        parametros.Add(param & "=" & valor)
-    End Sub
-
     'métodos
-    Public Enum QT
-        ''' <summary>
-        ''' Gestor converts its TipoQuery into QT by numeric value; here StoredProcedure is 0 and
-        ''' Texto is 1.
-        ''' </summary>
-        StoredProcedure
-        [Texto]
-    End Enum
-    Public Function Executar(Query As String, TipoQuery As QT, Timeout As Integer) As DataTable
-
-        'constrói connectionstring
-        Dim ConnectionString As String = ConstroiConnectionString()
-
-        'cria connection, comando, dataadapter e datatable
-        Dim connection As New SqlConnection(ConnectionString)
-        Dim comando As New SqlCommand(Query, connection)
-        ' Timeout is in seconds, and 0 means no limit. A negative value makes SqlCommand throw
-        ' ArgumentException outside the Try below, so that exception reaches the caller.
-        comando.CommandTimeout = Timeout
-
-        Select Case TipoQuery
-            Case QT.StoredProcedure
-                comando.CommandType = CommandType.StoredProcedure
-            Case QT.Texto
-                comando.CommandType = CommandType.Text
-        End Select
-
-        Dim adapter As New SqlDataAdapter(comando)
-        Dim tabela As New DataTable
-        tabela.Locale = Globalization.CultureInfo.InvariantCulture
-
-        'tenta obter o dado da base de dados
-        Try
-            connection.Open()
-            adapter.Fill(tabela)
-            connection.Close()
-            Return tabela
-        Catch ex As Exception
-            ER.ReportarErro(ErrorReporting.NV.DB, ex.Message, Nome)
-        End Try
-
-        Return New DataTable
-
-    End Function
     Public Function Testar() As Boolean
 
         'constrói connectionstring
@@ -102,38 +51,11 @@ Friend Class SQLMotor
         End Try
 
     End Function
-    Private Function ConstroiConnectionString() As String
-
-        'junção de todos os componentes
-        Dim connectionstring As String = "user id=" & Configuracao.Username & ";" & _
-                                         "data source=" & Configuracao.DataSource & ";" & _
-                                         "password=" & Configuracao.Password & ";" & _
-                                         "initial catalog=" & Configuracao.NomeBD & ";"
-
-        ' Extra parameters follow the four base keys. For example, Username "u", DataSource "srv",
-        ' Password "p", NomeBD "db" and the parameter ("Connect Timeout", "5") give "user
-        ' id=u;data source=srv;password=p;initial catalog=db;Connect Timeout=5;". A repeated
-        ' keyword takes its last value, so a parameter can override a base key.
-        If parametros.Count > 0 Then
-            For Each campo As String In parametros
-                connectionstring += (campo & ";")
-            Next
-        End If
-
-        'devolve connectionstring
-        Return connectionstring
-
-    End Function
 
     'propriedades
     Public ReadOnly Property Nome As String
         Get
             Return omeuNome
-        End Get
-    End Property
-    Public ReadOnly Property Tipo As String
-        Get
-            Return "SQL Server 200X"
         End Get
     End Property
 
