@@ -193,8 +193,7 @@ Public Class GestorLigacoes
     End Function
     ''' <summary>
     ''' ACCESS connections reject parameters. CStr uses the current culture, so a Double 1.5 may
-    ''' become "1,5". Each call appends a new entry, and repeating a name does not replace the
-    ''' earlier one.
+    ''' become "1,5". A repeated name is refused, and the earlier value stays.
     ''' </summary>
     Public Sub AdicionarParametro(NomeLigacao As String, NomeParametro As String, ValorParametro As Object)
 
