@@ -3,19 +3,18 @@
 ' database through Mono.Data.Sqlite; a file that does not exist is an error, not a new database.
 ' The other keys of the connection string (Provider, Password, Encrypt Database, File Mode,
 ' Persist Security Info) are accepted and ignored: nothing is encrypted.
-Imports Mono.Data.Sqlite
 
 Friend Class LigacaoSqlite
 
-    Friend Ligacao As SqliteConnection
+    Friend Ligacao As Mono.Data.Sqlite.SqliteConnection
 
     Sub New(ConnectionString As String)
         Dim chaves As New Common.DbConnectionStringBuilder
         chaves.ConnectionString = ConnectionString
-        Dim sqlite As New SqliteConnectionStringBuilder
+        Dim sqlite As New Mono.Data.Sqlite.SqliteConnectionStringBuilder
         sqlite.DataSource = CStr(chaves("Data Source"))
         sqlite.FailIfMissing = True
-        Ligacao = New SqliteConnection(sqlite.ConnectionString)
+        Ligacao = New Mono.Data.Sqlite.SqliteConnection(sqlite.ConnectionString)
     End Sub
 
     Public Sub Open()
@@ -29,20 +28,20 @@ End Class
 
 Friend Class ComandoSqlite
 
-    Friend Comando As SqliteCommand
+    Friend Comando As Mono.Data.Sqlite.SqliteCommand
 
     Sub New(Query As String, Ligacao As LigacaoSqlite)
-        Comando = New SqliteCommand(Query, Ligacao.Ligacao)
+        Comando = New Mono.Data.Sqlite.SqliteCommand(Query, Ligacao.Ligacao)
     End Sub
 
 End Class
 
 Friend Class AdaptadorSqlite
 
-    Private Adaptador As SqliteDataAdapter
+    Private Adaptador As Mono.Data.Sqlite.SqliteDataAdapter
 
     Sub New(Comando As ComandoSqlite)
-        Adaptador = New SqliteDataAdapter(Comando.Comando)
+        Adaptador = New Mono.Data.Sqlite.SqliteDataAdapter(Comando.Comando)
     End Sub
 
     Public Function Fill(Tabela As DataTable) As Integer
