@@ -1,6 +1,7 @@
 ' Stand-in plumbing, not the real providers: shared by OleDb.vb (for the ACE OLE DB provider) and
 ' SqlServerCe.vb (for SQL Server Compact). The file named by "Data Source=" is opened as a SQLite
-' database through Mono.Data.Sqlite; a file that does not exist is an error, not a new database.
+' database through Mono.Data.Sqlite; a file that does not exist, or none named, is an error at Open,
+' not a new database.
 ' The other keys of the connection string (Provider, Password, Encrypt Database, File Mode,
 ' Persist Security Info) are accepted and ignored: nothing is encrypted.
 
@@ -12,7 +13,7 @@ Friend Class LigacaoSqlite
         Dim chaves As New Common.DbConnectionStringBuilder
         chaves.ConnectionString = ConnectionString
         Dim sqlite As New Mono.Data.Sqlite.SqliteConnectionStringBuilder
-        sqlite.DataSource = CStr(chaves("Data Source"))
+        If chaves.ContainsKey("Data Source") Then sqlite.DataSource = CStr(chaves("Data Source"))
         sqlite.FailIfMissing = True
         Ligacao = New Mono.Data.Sqlite.SqliteConnection(sqlite.ConnectionString)
     End Sub

@@ -52,6 +52,16 @@ Public Class GestorTestes
     End Sub
 
     <Fact>
+    Public Sub LigacaoPorConfigurarLevantaErroDB()
+        Gestor.AdicionarLigacao(GestorLigacoes.LigTipo.MSACCESS, "Loja")
+        Gestor.AdicionarLigacao(GestorLigacoes.LigTipo.MSSQLC, "Compacta")
+        Assert.False(Gestor.Testar("Loja"))
+        Assert.False(Gestor.Testar("Compacta"))
+        Assert.Equal(0, Gestor.Executar("Compacta", "SELECT 1").Rows.Count)
+        Assert.Equal({"Loja", "Compacta", "Compacta"}, ErrosDB.Select(Function(e) e.Split("|"c).Last().Trim()))
+    End Sub
+
+    <Fact>
     Public Sub RegrasDoLog()
         Gestor.LimparLog()
         Assert.Contains("Entradas do log limpas", Gestor.DevolverUltimasEntradasDoLog().Single())
