@@ -13,7 +13,7 @@ Friend Class LigacaoSqlite
         Dim chaves As New Common.DbConnectionStringBuilder
         chaves.ConnectionString = ConnectionString
         Dim sqlite As New Mono.Data.Sqlite.SqliteConnectionStringBuilder
-        If chaves.ContainsKey("Data Source") Then sqlite.DataSource = CStr(chaves("Data Source"))
+        If chaves.ContainsKey("Data Source") AndAlso CStr(chaves("Data Source")) <> "" Then sqlite.DataSource = CStr(chaves("Data Source"))
         sqlite.FailIfMissing = True
         Ligacao = New Mono.Data.Sqlite.SqliteConnection(sqlite.ConnectionString)
     End Sub

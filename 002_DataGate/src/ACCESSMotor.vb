@@ -42,6 +42,7 @@ Friend Class ACCESSMotor
             connection.Close()
             Return dado
         Catch ex As Exception
+            connection.Close()
             ' The failure is reported under this connection's name and an empty table is returned.
             ' Callers can tell an error from an empty result only through ErroDB.
             ER.ReportarErro(ErrorReporting.NV.DB, ex.Message, Nome)
@@ -72,9 +73,9 @@ Friend Class ACCESSMotor
     End Function
     Private Function ConstroiConnectionString() As String
 
-        ' DataSource is the file path and is inserted unquoted, so it must not contain ';'.
+        ' DataSource is the file path, quoted so that it may contain ';'.
         Return "Provider=Microsoft.ACE.OLEDB.12.0;" & _
-               "Data Source=" & Configuracao.DataSource & ";" & _
+               "Data Source=""" & Replace(Configuracao.DataSource, """", """""") & """;" & _
                "Persist Security Info=False;"
 
     End Function

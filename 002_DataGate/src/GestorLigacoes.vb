@@ -70,7 +70,7 @@ Public Class GestorLigacoes
         End Get
         Set(value As String)
             Prefs.ErroPers = value
-            L.RegistaLog("Alterada preferência para usar um erro personalizado. Novo valor: " & value.ToString, "Gestor")
+            L.RegistaLog("Alterada preferência para usar um erro personalizado. Novo valor: " & value, "Gestor")
         End Set
     End Property
     Public Property LancarExcepcoesDoGestor As Boolean

@@ -120,9 +120,9 @@ Partial Friend Class SQLCMotor
         ' without encryption.
         If Not Configuracao.Password = "" Then
             ' With a password, the database is opened encrypted in shared-read file mode.
-            Return "Data Source=" & Configuracao.DataSource & ";Encrypt Database=True;Password=" & Configuracao.Password & ";File Mode=shared read;Persist Security Info=False;"
+            Return "Data Source=""" & Replace(Configuracao.DataSource, """", """""") & """;Encrypt Database=True;Password=""" & Replace(Configuracao.Password, """", """""") & """;File Mode=shared read;Persist Security Info=False;"
         Else
-            Return "Data Source=" & Configuracao.DataSource
+            Return "Data Source=""" & Replace(Configuracao.DataSource, """", """""") & """"
         End If
 
 

@@ -96,11 +96,11 @@ Partial Friend Class SQLMotor
 
     ''' <summary>
     ''' Uses a SQL Server login only. For DataSource "srv" and NomeBD "Vendas", the string starts
-    ''' "Data Source=srv;Initial Catalog=Vendas;".
+    ''' with Data Source="srv";Initial Catalog="Vendas"; each value is quoted, so it may contain ';'.
     ''' </summary>
     Private Function ConstroiConnectionString() As String
 
-        Return "Data Source=" & Configuracao.DataSource & ";Initial Catalog=" & Configuracao.NomeBD & ";Persist Security Info=True;User ID=" & Configuracao.Username & ";Password=" & Configuracao.Password
+        Return "Data Source=""" & Replace(Configuracao.DataSource, """", """""") & """;Initial Catalog=""" & Replace(Configuracao.NomeBD, """", """""") & """;Persist Security Info=True;User ID=""" & Replace(Configuracao.Username, """", """""") & """;Password=""" & Replace(Configuracao.Password, """", """""") & """"
 
     End Function
 

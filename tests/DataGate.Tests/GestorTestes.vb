@@ -49,6 +49,10 @@ Public Class GestorTestes
         Assert.Equal("Não fornecido", ex.Message)
         Assert.Equal("Falha: Ligação inexistente (Não fornecido)", ex.InnerException.Message)
         Assert.Single(ErrosGestor)
+
+        Gestor.ErroPersonalizado = Nothing
+        ex = Assert.Throws(Of Exception)(Function() Gestor.Executar("nenhuma", "SELECT 1"))
+        Assert.Equal("Ligação inexistente", ex.InnerException.Message)
     End Sub
 
     <Fact>
