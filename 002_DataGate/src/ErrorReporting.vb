@@ -42,8 +42,7 @@ Friend Class ErrorReporting
                 If Prefs.LancarEx = True Then
                     ' The outer exception's message is the connection name, and the formatted text
                     ' travels as the inner exception.
-                    Dim inne As New Exception(NomeLigacao, New Exception(msg))
-                    Throw inne
+                    Throw New Exception(NomeLigacao, New Exception(msg))
                 Else
                     RaiseEvent ErroGestor(msg)
                 End If
@@ -51,8 +50,7 @@ Friend Class ErrorReporting
             Case NV.DB
 
                 If Prefs.LancarExDB = True Then
-                    Dim inne As New Exception(NomeLigacao, New Exception(msg))
-                    Throw inne
+                    Throw New Exception(NomeLigacao, New Exception(msg))
                 Else
                     RaiseEvent ErroDB(msg, NomeLigacao)
                 End If
@@ -61,8 +59,7 @@ Friend Class ErrorReporting
             ' Grave always throws and ignores both preferences.
             Case NV.Grave
 
-                Dim inne As New Exception(NomeLigacao, New Exception(msg))
-                Throw inne
+                Throw New Exception(NomeLigacao, New Exception(msg))
 
         End Select
 

@@ -143,20 +143,17 @@ Public Class GestorLigacoes
         'sabe-se que não existe. decide o que fazer pelo tipo de ligação que pede para adicionar
         Select Case TipoLigacao
             Case LigTipo.MSACCESS
-                Dim _l As New ACCESSMotor(NomeLigacao)
                 ' The key is lowercased, but the motor keeps NomeLigacao in its original case as
                 ' Nome, and that is what ErroDB reports.
-                Ligacoes.Add(LCase(NomeLigacao), _l)
+                Ligacoes.Add(LCase(NomeLigacao), New ACCESSMotor(NomeLigacao))
                 L.RegistaLog("Nova ligação ACCESS adicionada.", "Gestor")
                 Return True
             Case LigTipo.MSSQL
-                Dim _l As New SQLMotor(NomeLigacao)
-                Ligacoes.Add(LCase(NomeLigacao), _l)
+                Ligacoes.Add(LCase(NomeLigacao), New SQLMotor(NomeLigacao))
                 L.RegistaLog("Nova ligação SQL200X adicionada.", "Gestor")
                 Return True
             Case LigTipo.MSSQLC
-                Dim _l As New SQLCMotor(NomeLigacao)
-                Ligacoes.Add(LCase(NomeLigacao), _l)
+                Ligacoes.Add(LCase(NomeLigacao), New SQLCMotor(NomeLigacao))
                 L.RegistaLog("Nova ligação SQL Compact adicionada.", "Gestor")
                 Return True
         End Select
@@ -174,15 +171,12 @@ Public Class GestorLigacoes
         Dim classe As String = Split(Ligacoes(LCase(NomeLigacao)).ToString, ".")(UBound(Split(Ligacoes(LCase(NomeLigacao)).ToString, ".")))
         Select Case LCase(classe)
             Case "accessmotor"
-                Dim tempMotor As ACCESSMotor = CType(Ligacoes(LCase(NomeLigacao)), ACCESSMotor)
                 ' Only the dictionary entry is dropped. Motors keep no connection object in
                 ' fields, so nothing else is held.
                 Ligacoes.Remove(LCase(NomeLigacao))
             Case "sqlmotor"
-                Dim tempMotor As SQLMotor = CType(Ligacoes(LCase(NomeLigacao)), SQLMotor)
                 Ligacoes.Remove(LCase(NomeLigacao))
             Case "sqlcmotor"
-                Dim tempMotor As SQLCMotor = CType(Ligacoes(LCase(NomeLigacao)), SQLCMotor)
                 Ligacoes.Remove(LCase(NomeLigacao))
         End Select
 
