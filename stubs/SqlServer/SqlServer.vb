@@ -119,15 +119,15 @@ Class Sessao
         ElseIf Not File.Exists(ficheiro) Then
             falha = Erro(4060, 11, "Cannot open database """ & bd & """ requested by the login. The login failed.")
         End If
-        If falha IsNot Nothing Then Enviar(J(falha, Feito(&HFD, 2, 0))) : Return False
+        If falha IsNot Nothing Then Enviar(Junta(falha, Feito(&HFD, 2, 0))) : Return False
         Base = New SqliteConnection("Data Source=" & ficheiro)
         Base.Open()
         Tamanho = BitConverter.ToInt32(Dados, 8)
         'a versão TDS pedida volta na LOGINACK, em big-endian
-        Enviar(J(Token(&HE3, J(CByte(1), BV(bd), CByte(0))),
-                 Token(&HE3, J(CByte(7), CByte(5), Colacao, CByte(0))),
-                 Token(&HE3, J(CByte(4), BV(CStr(Tamanho)), CByte(0))),
-                 Token(&HAD, J(CByte(1), Dados(7), Dados(6), Dados(5), Dados(4), BV("Microsoft SQL Server"), &HD007000F)),
+        Enviar(Junta(Token(&HE3, Junta(CByte(1), BVarChar(bd), CByte(0))),
+                 Token(&HE3, Junta(CByte(7), CByte(5), Colacao, CByte(0))),
+                 Token(&HE3, Junta(CByte(4), BVarChar(CStr(Tamanho)), CByte(0))),
+                 Token(&HAD, Junta(CByte(1), Dados(7), Dados(6), Dados(5), Dados(4), BVarChar("Microsoft SQL Server"), &HD007000F)),
                  Feito(&HFD, 0, 0)))
         Return True
     End Function
@@ -188,7 +188,7 @@ Class Sessao
                 Return Resultados(cmd, fim)
             End Using
         Catch ex As Exception
-            Return J(Erro(50000, 16, ex.Message), Feito(fim, 2, 0))
+            Return Junta(Erro(50000, 16, ex.Message), Feito(fim, 2, 0))
         End Try
     End Function
 
@@ -254,18 +254,18 @@ Class Sessao
                     Next
                     linhas.Add(v)
                 End While
-                w.Write(J(CByte(&H81), CShort(tipos.Length)))
+                w.Write(Junta(CByte(&H81), CShort(tipos.Length)))
                 For i = 0 To tipos.Length - 1
                     If tipos(i) = 0 Then tipos(i) = 3
-                    w.Write(J(0, CShort(1), If(tipos(i) = 1, J(CByte(&H26), CByte(8)), If(tipos(i) = 2, J(CByte(&H6D), CByte(8)), J(CByte(&HE7), CShort(-1), Colacao))), BV(leitor.GetName(i))))
+                    w.Write(Junta(0, CShort(1), If(tipos(i) = 1, Junta(CByte(&H26), CByte(8)), If(tipos(i) = 2, Junta(CByte(&H6D), CByte(8)), Junta(CByte(&HE7), CShort(-1), Colacao))), BVarChar(leitor.GetName(i))))
                 Next
                 For Each v In linhas
                     w.Write(CByte(&HD1))
                     For i = 0 To v.Length - 1
                         If v(i) Is DBNull.Value Then
-                            w.Write(If(tipos(i) = 3, J(-1L), J(CByte(0))))
+                            w.Write(If(tipos(i) = 3, Junta(-1L), Junta(CByte(0))))
                         ElseIf tipos(i) < 3 Then
-                            w.Write(If(tipos(i) = 1, J(CByte(8), Convert.ToInt64(v(i))), J(CByte(8), Convert.ToDouble(v(i)))))
+                            w.Write(If(tipos(i) = 1, Junta(CByte(8), Convert.ToInt64(v(i))), Junta(CByte(8), Convert.ToDouble(v(i)))))
                         Else 'NVARCHAR(MAX): comprimento total, um pedaço e o terminador
                             Dim b = Encoding.Unicode.GetBytes(Convert.ToString(v(i), CultureInfo.InvariantCulture))
                             w.Write(CLng(b.Length))
@@ -283,23 +283,23 @@ Class Sessao
     End Function
 
     Function Erro(numero As Integer, classe As Byte, texto As String) As Byte()
-        Return Token(&HAA, J(numero, CByte(1), classe, CUShort(texto.Length), Encoding.Unicode.GetBytes(texto), BV("SqlServer"), CByte(0), 1))
+        Return Token(&HAA, Junta(numero, CByte(1), classe, CUShort(texto.Length), Encoding.Unicode.GetBytes(texto), BVarChar("SqlServer"), CByte(0), 1))
     End Function
 
     Function Feito(token As Byte, estado As Short, linhas As Long) As Byte()
-        Return J(token, estado, CShort(0), linhas)
+        Return Junta(token, estado, CShort(0), linhas)
     End Function
 
     Function Token(tipo As Byte, corpo As Byte()) As Byte()
-        Return J(tipo, CUShort(corpo.Length), corpo)
+        Return Junta(tipo, CUShort(corpo.Length), corpo)
     End Function
 
-    Function BV(s As String) As Byte()
-        Return J(CByte(s.Length), Encoding.Unicode.GetBytes(s))
+    Function BVarChar(s As String) As Byte()
+        Return Junta(CByte(s.Length), Encoding.Unicode.GetBytes(s))
     End Function
 
     'junta as partes em little-endian, cada uma com o tamanho do seu tipo
-    Function J(ParamArray partes() As Object) As Byte()
+    Function Junta(ParamArray partes() As Object) As Byte()
         Dim ms As New MemoryStream, w As New BinaryWriter(ms)
         For Each p In partes
             Select Case Type.GetTypeCode(p.GetType())
